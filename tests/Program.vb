@@ -30,7 +30,8 @@ Public Class Program
 
     ''' <summary>
     ''' Opens a new search window with Form1's button, as a person would. The test host runs from
-    ''' the SDK's folder, so the program's folder is set to the tests' one, beside GEtScreen.exe, or to the one given.
+    ''' the SDK's folder, so the program's folder is set to the tests' one, beside GEtScreen.exe, or
+    ''' to the one given.
     ''' </summary>
     Public Shared Function OpenSearchWindow(Optional ByVal startpath As String = Nothing) As GEtScreen.Form7
         Form1.startpath = If(startpath, AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar))

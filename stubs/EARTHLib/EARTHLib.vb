@@ -1,7 +1,7 @@
 ' Stand-in for Google Earth's COM library EARTHLib: these machines have neither Google Earth nor COM.
 ' It holds only the members that Form1 and Form7 call, keeps the temporary places and the camera as
-' Google Earth would, and writes a line to standard output for each call, so that a run shows what
-' Google Earth was told.
+' Google Earth would, and writes a line to standard output for each file opened, camera set and place
+' hidden, so that a run shows what Google Earth was told.
 
 Public Class ApplicationGE
     Private camera As New CameraInfoGE
