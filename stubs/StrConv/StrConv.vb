@@ -19,7 +19,7 @@ Public Module StrConvStandIn
     End Sub
 
     Public Function StrConv(ByVal str As String, ByVal conversion As VbStrConv, Optional ByVal localeID As Integer = 0) As String
-        If conversion <> VbStrConv.SimplifiedChinese OrElse String.IsNullOrEmpty(str) Then
+        If conversion <> VbStrConv.SimplifiedChinese Then
             Return Microsoft.VisualBasic.Strings.StrConv(str, conversion, localeID)
         End If
         Dim status As Integer = 0
