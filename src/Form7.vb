@@ -74,14 +74,15 @@ Public Class Form7
             allString = ""
             myHttpWebRequest = Net.WebRequest.Create(urlCreat)
             myHttpWebRequest.UserAgent = "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.1; .NET CLR 2.0.50727; Maxthon 2.0)"
-            myHttpWebResponse = myHttpWebRequest.GetResponse
             Try
+                myHttpWebResponse = myHttpWebRequest.GetResponse
                 Application.DoEvents()
                 myHttpWebResponse = myHttpWebRequest.GetResponse
                 streamStop = myHttpWebResponse.GetResponseStream
                 streamRead = New IO.StreamReader(streamStop, System.Text.Encoding.GetEncoding("gb2312"))
                 allString = streamRead.ReadToEnd()
-            Catch ex As TimeoutException
+                myHttpWebResponse.Close()
+            Catch ex As Net.WebException
                 ToolStripStatusLabel1.Text = "无法连接网络，请稍候再试"
                 Exit Sub
             End Try
@@ -229,7 +230,7 @@ Public Class Form7
 
             adjStreamRead.Close()
 
-            ComboBox1.SelectedItem = ComboBox1.Items.Item(0)
+            If ComboBox1.Items.Count > 0 Then ComboBox1.SelectedItem = ComboBox1.Items.Item(0)
             ComboBox1.EndUpdate()
 
             Return 1
@@ -451,8 +452,8 @@ Public Class Form7
         filestring = filestring & "      </LabelStyle>" & Chr(13)
         filestring = filestring & "   </Style>" & Chr(13)
         filestring = filestring & "   <Placemark>" & Chr(13)
-        filestring = filestring & "      <name>" & DataGridView1.Rows(nowIndex).Cells(1).Value & "</name>" & Chr(13)
-        filestring = filestring & "      <Snippet>" & DataGridView1.Rows(nowIndex).Cells(0).Value & "/" & DataGridView1.Rows(nowIndex).Cells(4).Value & "</Snippet>" & Chr(13)
+        filestring = filestring & "      <name>" & System.Security.SecurityElement.Escape(DataGridView1.Rows(nowIndex).Cells(1).Value) & "</name>" & Chr(13)
+        filestring = filestring & "      <Snippet>" & System.Security.SecurityElement.Escape(DataGridView1.Rows(nowIndex).Cells(0).Value & "/" & DataGridView1.Rows(nowIndex).Cells(4).Value) & "</Snippet>" & Chr(13)
         filestring = filestring & "      <styleUrl>#point_n</styleUrl>" & Chr(13)
         filestring = filestring & "      <description><![CDATA[" & Chr(13)
         filestring = filestring & "         <table>" & Chr(13)
@@ -535,7 +536,8 @@ Public Class Form7
             streamStop = myHttpWebResponse.GetResponseStream
             streamRead = New IO.StreamReader(streamStop, System.Text.Encoding.GetEncoding("gb2312"))
             allString = streamRead.ReadToEnd()
-        Catch ex As TimeoutException
+            myHttpWebResponse.Close()
+        Catch ex As Net.WebException
             ToolStripStatusLabel1.Text = "无法连接网络，请稍候再试"
             Return True
         End Try
@@ -605,6 +607,7 @@ Public Class Form7
 
     Private Sub Form7_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Me.Hide()
+        e.Cancel = (e.CloseReason = CloseReason.UserClosing)
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click

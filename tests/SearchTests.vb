@@ -48,4 +48,24 @@ Public Class SearchTests
         Program.Search(window, " ")
         Assert.Equal("请输入要搜索的地名", window.ToolStripStatusLabel1.Text)
     End Sub
+
+    <Fact>
+    Public Sub UnreachableSiteIsReportedWhenSearchingAndPaging()
+        Program.Search(window, "北京")
+        Dim searchSite As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+        Dim closed As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        closed.Start()
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & CType(closed.LocalEndpoint, Net.IPEndPoint).Port)
+        closed.Stop()
+        Try
+            window.Button4.PerformClick()
+            Assert.Equal("无法连接网络，请稍候再试", window.ToolStripStatusLabel1.Text)
+            window.ToolStripStatusLabel1.Text = ""
+            Program.Search(window, "天安门")
+            Assert.Equal("无法连接网络，请稍候再试", window.ToolStripStatusLabel1.Text)
+            Assert.Equal(10, window.DataGridView1.Rows.Count)
+        Finally
+            Net.WebRequest.DefaultWebProxy = searchSite
+        End Try
+    End Sub
 End Class
