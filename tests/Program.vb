@@ -11,15 +11,20 @@ Public Class Program
     Private ReadOnly searchSite As Process
 
     Public Sub New()
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
+        Dim port As Integer = FreePort()
         searchSite = Process.Start(New ProcessStartInfo("mono", "SearchServer.exe " & port) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory})
         searchSite.StandardOutput.ReadLine() 'listening
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & port)
     End Sub
+
+    ''' <summary>A loopback port that nothing listens on.</summary>
+    Public Shared Function FreePort() As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        FreePort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+    End Function
 
     ''' <summary>The default instances belong to the calling thread, as in the program.</summary>
     Public Shared ReadOnly Property Form1 As GEtScreen.Form1

@@ -53,10 +53,7 @@ Public Class SearchTests
     Public Sub UnreachableSiteIsReportedWhenSearchingAndPaging()
         Program.Search(window, "北京")
         Dim searchSite As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
-        Dim closed As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        closed.Start()
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & CType(closed.LocalEndpoint, Net.IPEndPoint).Port)
-        closed.Stop()
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & Program.FreePort())
         Try
             window.Button4.PerformClick()
             Assert.Equal("无法连接网络，请稍候再试", window.ToolStripStatusLabel1.Text)
