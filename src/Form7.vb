@@ -372,7 +372,7 @@ Public Class Form7
         End If
 
         '先求出两点连线的夹角值，再求出距离
-        f = 3.14159265358979D
+        f = PI
         r = (jd1 - jd2) * f / 180
         r = Sin(wd1 * f / 180) * Sin(wd2 * f / 180) + Cos(wd1 * f / 180) * Cos(wd2 * f / 180) * Cos(r)
         ' Rounding can push the cosine just past ±1, and Acos has no real result there.
