@@ -67,7 +67,7 @@ Public Class Form7
             ' Every byte is appended as "%" plus its hex value, which percent-encodes the GB2312
             ' keyword by hand.
             For bytesCount = 0 To myByte.GetUpperBound(0)
-                urlCreat = urlCreat & "%" & Hex(Int(myByte(bytesCount).ToString))
+                urlCreat = urlCreat & "%" & Hex(myByte(bytesCount))
             Next
             urlCreat = urlCreat & "&cp=1&rad=5000"
             urlString = urlCreat
@@ -131,7 +131,7 @@ Public Class Form7
                 namePostion = ""
                 nowCount = 0
                 For bytesCount = 0 To infoCount
-                    tmpStr = Trim(infostring(bytesCount).ToString)
+                    tmpStr = Trim(infostring(bytesCount))
                     If InStr(tmpStr, "infos.push") > 0 Then
                         DataGridView1.Rows.Add()
 
@@ -403,7 +403,7 @@ Public Class Form7
         TabNumber = TabLonLa.Columns.Add("number", tmpcolumnInt) '定义一个数据列，用于保存中国地图留白的序号
 
         '读取adjustcoord.txt中的地图额外校准点数据，存入数据表
-        Dim tmpint As Integer = LoadAdjustCoord()
+        LoadAdjustCoord()
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -554,7 +554,7 @@ Public Class Form7
         namePostion = ""
         nowCount = 0
         For bytesCount = 0 To InfoCount
-            tmpStr = Trim(infostring(bytesCount).ToString)
+            tmpStr = Trim(infostring(bytesCount))
             If InStr(tmpStr, "infos.push") > 0 Then
                 DataGridView1.Rows.Add()
 
@@ -612,8 +612,8 @@ Public Class Form7
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         '清除用google earth中所有的搜索地名
-        Dim gefc As New EARTHLib.FeatureCollectionGE
-        Dim gef As New EARTHLib.FeatureGE
+        Dim gefc As EARTHLib.FeatureCollectionGE
+        Dim gef As EARTHLib.FeatureGE
         gefc = Form1.khapp.GetTemporaryPlaces.GetChildren
         ' Only the first temporary place named "GEtSearchPlace" is hidden. It is made invisible,
         ' not removed.
