@@ -17,8 +17,8 @@ Public Class Form7
     ''' This counts the rows in TabLonLa and is the next row index.
     ''' </summary>
     Public TabCount As Integer = 0 'TabLonLa列表中数据的条数
-    Public TestLon As Decimal = 0  '矫正经度
-    Public TestLa As Decimal = 0   '矫正纬度
+    Public AdjustLon As Decimal = 0  '矫正经度
+    Public AdjustLa As Decimal = 0   '矫正纬度
 
     ''' <summary>
     ''' The current search URL, including its page parameter "cp=". Empty means there is nothing to
@@ -35,7 +35,7 @@ Public Class Form7
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         '按地名搜索地标
         Dim myByte() As Byte '新建一个位元数组
-        Dim myTxtBytes As Text.Encoding '将输入文字转换为指定代码页，存为词汇串
+        Dim myTxtEncoding As Text.Encoding '将输入文字转换为指定代码页，存为词汇串
         Dim bytesCount As Integer '位元数组中位置
         Dim namePostion, creatName, tmpStr As String  '使用Infostring时循环累加寻找位置
         Dim countPosition, countPositionEnd As Integer '循环累加寻找位置
@@ -57,11 +57,11 @@ Public Class Form7
             ToolStripStatusLabel1.Text = "请输入要搜索的地名"
         Else
             ToolStripStatusLabel1.Text = "正在搜索中..."
-            myTxtBytes = System.Text.Encoding.GetEncoding("gb2312")
+            myTxtEncoding = System.Text.Encoding.GetEncoding("gb2312")
             ' Traditional input is first turned into Simplified Chinese (locale &H804), so the
             ' GB2312 encoding below can represent it.
             creatName = StrConv(TextBox1.Text, VbStrConv.SimplifiedChinese, &H804)
-            myByte = myTxtBytes.GetBytes(creatName)
+            myByte = myTxtEncoding.GetBytes(creatName)
             bytesCount = 0
             urlCreat = "http://www.51ditu.com/maps?c=%C8%AB%B9%FA&p=&wd="
             ' Every byte is appended as "%" plus its hex value, which percent-encodes the GB2312
@@ -283,8 +283,8 @@ Public Class Form7
 
     ''' <summary>
     ''' This looks at calibration points within ±1 degree of the given point and keeps the nearest
-    ''' one by Point2Distance. Its fields 5 and 6 go into TestLon/TestLa, and ComboBox1 is moved to
-    ''' that point.
+    ''' one by Point2Distance. Its fields 5 and 6 go into AdjustLon/AdjustLa, and ComboBox1 is moved
+    ''' to that point.
     ''' </summary>
     Private Function AdjustCity(ByVal flon As Decimal, ByVal fla As Decimal) As Integer
         '将地名搜索器定位到附近的校准点
@@ -313,8 +313,8 @@ Public Class Form7
 
         If tmpCombox.Items.Count <= 0 Then
             '没有找到校准点
-            TestLon = "0.000000"
-            TestLa = "0.000000"
+            AdjustLon = "0.000000"
+            AdjustLa = "0.000000"
             ComboBox1.Text = "无校准点"
             Return -1
         End If
@@ -334,8 +334,8 @@ Public Class Form7
             End If
         Next
 
-        TestLon = datainstring(tmpcity, ",", 5)
-        TestLa = datainstring(tmpcity, ",", 6)
+        AdjustLon = datainstring(tmpcity, ",", 5)
+        AdjustLa = datainstring(tmpcity, ",", 6)
 
         cityCode = datainstring(tmpcity, ",", 7)
         For i = 0 To ComboBox1.Items.Count - 1
@@ -427,10 +427,10 @@ Public Class Form7
             Form1.khv.FocusPointLongitude = DataGridView1.Rows(nowIndex).Cells(2).Value - Cos((DataGridView1.Rows(nowIndex).Cells(2).Value - 117) * 3.1415926535897911 / 180) / 10 + (0.094)
             Form1.khv.FocusPointLatitude = DataGridView1.Rows(nowIndex).Cells(3).Value - (0.0004) * (DataGridView1.Rows(nowIndex).Cells(3).Value - 36)
         Else
-            ' TestLon and TestLa are the adjusted values of the nearest calibration point, set by
-            ' AdjustCity, and they are added here as offsets.
-            Form1.khv.FocusPointLongitude = DataGridView1.Rows(nowIndex).Cells(2).Value + TestLon
-            Form1.khv.FocusPointLatitude = DataGridView1.Rows(nowIndex).Cells(3).Value + TestLa
+            ' AdjustLon and AdjustLa are the adjusted values of the nearest calibration point, set
+            ' by AdjustCity, and they are added here as offsets.
+            Form1.khv.FocusPointLongitude = DataGridView1.Rows(nowIndex).Cells(2).Value + AdjustLon
+            Form1.khv.FocusPointLatitude = DataGridView1.Rows(nowIndex).Cells(3).Value + AdjustLa
         End If
 
         Dim filestring As String
