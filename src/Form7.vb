@@ -511,8 +511,8 @@ Public Class Form7
             urlNow = urlNow - 1
         End If
 
-        ' The page number and label change before the request is sent. A timeout leaves them on
-        ' the new page while the old rows stay.
+        ' The page number and label change before the request is sent. A failed request leaves them
+        ' on the new page while the old rows stay.
         Label2.Text = urlNow & "/" & urlCount
 
         Dim bytesCount As Integer = 0  '位元数组中位置
