@@ -1,5 +1,3 @@
-Imports System.Math
-
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Form7
     Inherits System.Windows.Forms.Form
